@@ -417,3 +417,12 @@ Public Class frmOutput
 
 
 End Class
+
+''' <summary>
+''' Table that frmOutput shows, passed as its Ksw: P potentials, S S-matrix, R cross sections.
+''' </summary>
+Public Enum PforR
+    P = 1
+    S = 2
+    R = 3
+End Enum
