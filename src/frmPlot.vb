@@ -443,15 +443,13 @@ Public Class frmPlot
         If PictureBox1.Image Is Nothing Then Return
 
         Clipboard.Clear()
-        ' A separate bitmap goes to the clipboard and is disposed afterwards, leaving
-        ' PictureBox1.Image untouched.
+        ' A separate bitmap goes to the clipboard, leaving PictureBox1.Image untouched. It is not
+        ' disposed: under Mono the clipboard keeps the bitmap itself and reads it when pasted.
         bmp = New Bitmap(PictureBox1.Image)
         Clipboard.SetImage(bmp)
 
         '## beep
         Beep()
-
-        bmp.Dispose()
     End Sub
 
 #End Region
