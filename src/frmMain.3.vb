@@ -393,6 +393,8 @@ Partial Public Class frmMain
             deffn = sfd1.FileName
             ' False overwrites an existing file rather than appending.
             Using sw As New StreamWriter(deffn, False)
+                ' CR+LF on every system, as the reader splits lines on it.
+                sw.NewLine = vbCrLf
                 ' Lines starting with "*" are comments that the reader skips.
                 sw.WriteLine("* RENLALOR parameter file: (" + DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + ")")
                 sw.WriteLine("*")

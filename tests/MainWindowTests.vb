@@ -1,13 +1,4 @@
 Public Class MainWindowTests
-    ''' <summary>
-    ''' J2 through the code's own chain, with the Becchetti-Greenlees set on the default p + 58Ni
-    ''' at 35 MeV.
-    ''' </summary>
-    Private Shared Sub Calculate(f As frmMain)
-        f.GOP1ToolStripMenuItem.PerformClick()
-        f.Button1.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub J1_StartShowsTheDefaults()
         RunMain(Sub(f)

@@ -1,15 +1,6 @@
 Imports System.Reflection
 
 Public Class ResultWindowTests
-    Private Shared Sub Calculate(f As frmMain)
-        f.GOP1ToolStripMenuItem.PerformClick()
-        f.Button1.PerformClick()
-    End Sub
-
-    Private Shared Function Newest(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T)().Last()
-    End Function
-
     Private Shared Function Lines(o As frmOutput) As String()
         Return o.TextBox1.Text.Split({vbCrLf}, StringSplitOptions.None)
     End Function

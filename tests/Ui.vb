@@ -11,6 +11,8 @@ Friend Module Ui
     Friend Seen As New List(Of String)
     Private ReadOnly Replies As New Queue(Of String)
     Private Answered As Form
+    Private FileDialog As Form
+    Private FileName As String
 
     ''' <summary>
     ''' Replies to the next modal windows in turn: a button ("OK", "Yes", "No", "Cancel") for a
@@ -53,19 +55,52 @@ Friend Module Ui
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
     End Sub
 
+    ''' <summary>
+    ''' J2 through the code's own chain, with the Becchetti-Greenlees set on the reaction in the boxes.
+    ''' </summary>
+    Sub Calculate(f As frmMain)
+        f.GOP1ToolStripMenuItem.PerformClick()
+        f.Button1.PerformClick()
+    End Sub
+
+    ''' <summary>The window of this kind opened last.</summary>
+    Function Newest(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>Writes lines to a file in the temp folder, ended by CR+LF as the readers want.</summary>
+    Function TempFile(name As String, ParamArray lines() As String) As String
+        Dim p = Path.Combine(Path.GetTempPath(), name)
+        File.WriteAllText(p, String.Join(vbCrLf, lines) & vbCrLf)
+        Return p
+    End Function
+
     Private Sub AnswerModal(sender As Object, e As EventArgs)
+        Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance
         Dim dlg = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso f IsNot Answered)
         If dlg Is Nothing Then Return
-        Answered = dlg
-        Dim message = dlg.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim answer = If(Replies.Count > 0, Replies.Dequeue(), "Cancel")
-        Seen.Add(dlg.Text & ": " & If(message Is Nothing, "", CStr(message.GetValue(dlg))))
-        If message IsNot Nothing OrElse answer = "Cancel" Then
-            dlg.DialogResult = CType([Enum].Parse(GetType(DialogResult), answer), DialogResult)
-        Else
-            ' A file dialog: the path goes into its file name box, then its Open or Save button.
-            dlg.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = answer
-            dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+        Dim message = dlg.GetType().GetField("msgbox_text", Hidden)
+        If dlg IsNot FileDialog Then
+            Dim answer = If(Replies.Count > 0, Replies.Dequeue(), "Cancel")
+            Seen.Add(dlg.Text & ": " & If(message Is Nothing, "", CStr(message.GetValue(dlg))))
+            If message IsNot Nothing OrElse answer = "Cancel" Then
+                Answered = dlg
+                dlg.DialogResult = CType([Enum].Parse(GetType(DialogResult), answer), DialogResult)
+                Return
+            End If
+            ' Mono's file view draws thumbnails of image files on a thread that deadlocks with the
+            ' dialog closing meanwhile: it is stopped here, and the path given on the next tick.
+            Dim view = dlg.Controls.Cast(Of Control)().First(Function(c) c.GetType().Name = "MWFFileView")
+            Dim thumbnails = view.GetType().GetField("thumbCreator", Hidden).GetValue(view)
+            If thumbnails IsNot Nothing Then thumbnails.GetType().GetField("stopped", Hidden).SetValue(thumbnails, True)
+            FileDialog = dlg
+            FileName = answer
+            Return
         End If
+        ' The path goes into the file name box, then the Open or Save button is clicked once the
+        ' tick is over, so that a message box it opens is answered too.
+        Answered = dlg
+        dlg.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).OrderBy(Function(c) c.Top).First().Text = FileName
+        dlg.BeginInvoke(New Action(AddressOf dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick))
     End Sub
 End Module
