@@ -35,6 +35,39 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub J2_WarningsStopOrGoOnAsAnswered()
+        RunMain(Sub(f)
+                    f.TextBox36.Text = "200"
+                    f.Button1.PerformClick()
+                    Assert.Equal({"Error in READY: Dimension Error: Lmax > Ldim" & vbCrLf & "Lmax=200 Ldim=150"}, Seen)
+                    Assert.False(f.Button2.Enabled)
+                    f.TextBox36.Text = "24"
+                    f.TextBox32.Text = "0.5"
+                    Reply("No")
+                    f.Button1.PerformClick()
+                    Assert.StartsWith("Warning in READY: << WARNING >> .... DRHO > 0.3 !!", Seen(1))
+                    Assert.False(f.Button2.Enabled)
+                    ' Alpha on alpha: Yes symmetrizes, so only even L are solved.
+                    f.TextBox32.Text = "0.1"
+                    For Each t In {f.TextBox1, f.TextBox4}
+                        t.Text = "4"
+                    Next
+                    For Each t In {f.TextBox2, f.TextBox5}
+                        t.Text = "2"
+                    Next
+                    f.TextBox3.Text = "0"
+                    Reply("Yes")
+                    f.Button1.PerformClick()
+                    Assert.Equal(3, Seen.Count)
+                    Assert.StartsWith("identical?: Projectile and Target seem to be identical particles.", Seen(2))
+                    Assert.True(f.Button2.Enabled)
+                    For l = 0 To 24
+                        Assert.Equal(If(l Mod 2 = 0, 1.0, 0.0), f.SMabs(l, 0), 3)
+                    Next
+                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub J16_GlobalSetFillsTheBoxesAndWarnsOutsideItsRange()
         RunMain(Sub(f)
                     ' Watson-Singh-Segel on p + 12C at 30 MeV, inside its range: no warning.
