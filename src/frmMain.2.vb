@@ -452,7 +452,7 @@ Partial Public Class frmMain
         DLG.Activate()
         'Data
         'Exp. X-section
-        If NExpmax > 0 And CheckBox3.Checked Then
+        If NExpmax >= 0 And CheckBox3.Checked Then
             DLG.ExpStore(NExpmax, XExpdata)
         End If
 
@@ -533,7 +533,7 @@ Partial Public Class frmMain
 
         'Data
         'Exp. Pol data
-        If NExpmax > 0 And CheckBox3.Checked Then
+        If NExpmax >= 0 And CheckBox3.Checked Then
             DLG.ExpStore(NExpmax, PExpdata)
         End If
 

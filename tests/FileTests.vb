@@ -79,6 +79,7 @@ Public Class FileTests
     Public Sub J12_ExperimentalDataReachTheCrossSectionAndPolarizationPlots()
         Dim good = TempFile("j12.dat", "* angle X error [Pol error]", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02", "/end/", "30  1  1")
         Dim bad = TempFile("j12bad.dat", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02  7")
+        Dim one = TempFile("j12one.dat", "40  1.5  0.1  0.25  0.02")
         Dim points = GetType(frmPlot).GetField("XYExpstore", BindingFlags.NonPublic Or BindingFlags.Instance)
         RunMain(Sub(f)
                     Reply(bad)
@@ -93,6 +94,13 @@ Public Class FileTests
                     Assert.Equal({10, 1.2, 0.1, -0.1, 20, 0.8, 0.05, -0.05}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
                     f.Button7.PerformClick()
                     Assert.Equal({10, -999, 1, -1, 20, 0.3, 0.02, -0.02}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    ' A file of one point (NExpmax = 0) reaches both plots too.
+                    Reply(one)
+                    f.Button9.PerformClick()
+                    f.Button6.PerformClick()
+                    Assert.Equal({40, 1.5, 0.1, -0.1}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    f.Button7.PerformClick()
+                    Assert.Equal({40, 0.25, 0.02, -0.02}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
                 End Sub)
     End Sub
 End Class
