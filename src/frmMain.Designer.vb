@@ -461,7 +461,6 @@ Partial Class frmMain
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.Size = New System.Drawing.Size(60, 19)
         Me.TextBox1.TabIndex = 1
-        Me.TextBox1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label2
         '
@@ -477,7 +476,6 @@ Partial Class frmMain
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.Size = New System.Drawing.Size(40, 19)
         Me.TextBox2.TabIndex = 3
-        Me.TextBox2.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label3
         '
@@ -493,7 +491,6 @@ Partial Class frmMain
         Me.TextBox3.Name = "TextBox3"
         Me.TextBox3.Size = New System.Drawing.Size(40, 19)
         Me.TextBox3.TabIndex = 5
-        Me.TextBox3.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label4
         '
@@ -509,7 +506,6 @@ Partial Class frmMain
         Me.TextBox4.Name = "TextBox4"
         Me.TextBox4.Size = New System.Drawing.Size(60, 19)
         Me.TextBox4.TabIndex = 7
-        Me.TextBox4.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label5
         '
@@ -525,7 +521,6 @@ Partial Class frmMain
         Me.TextBox5.Name = "TextBox5"
         Me.TextBox5.Size = New System.Drawing.Size(40, 19)
         Me.TextBox5.TabIndex = 9
-        Me.TextBox5.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label6
         '
@@ -541,7 +536,6 @@ Partial Class frmMain
         Me.TextBox6.Name = "TextBox6"
         Me.TextBox6.Size = New System.Drawing.Size(60, 19)
         Me.TextBox6.TabIndex = 11
-        Me.TextBox6.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'ComboBox1
         '
@@ -575,7 +569,6 @@ Partial Class frmMain
         Me.TextBox7.Name = "TextBox7"
         Me.TextBox7.Size = New System.Drawing.Size(80, 19)
         Me.TextBox7.TabIndex = 1
-        Me.TextBox7.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label8
         '
@@ -591,7 +584,6 @@ Partial Class frmMain
         Me.TextBox8.Name = "TextBox8"
         Me.TextBox8.Size = New System.Drawing.Size(80, 19)
         Me.TextBox8.TabIndex = 3
-        Me.TextBox8.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label9
         '
@@ -607,7 +599,6 @@ Partial Class frmMain
         Me.TextBox9.Name = "TextBox9"
         Me.TextBox9.Size = New System.Drawing.Size(80, 19)
         Me.TextBox9.TabIndex = 5
-        Me.TextBox9.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label10
         '
@@ -623,7 +614,6 @@ Partial Class frmMain
         Me.TextBox10.Name = "TextBox10"
         Me.TextBox10.Size = New System.Drawing.Size(80, 19)
         Me.TextBox10.TabIndex = 7
-        Me.TextBox10.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label38
         '
@@ -639,7 +629,6 @@ Partial Class frmMain
         Me.TextBox34.Name = "TextBox34"
         Me.TextBox34.Size = New System.Drawing.Size(80, 19)
         Me.TextBox34.TabIndex = 9
-        Me.TextBox34.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label13
         '
@@ -655,7 +644,6 @@ Partial Class frmMain
         Me.TextBox11.Name = "TextBox11"
         Me.TextBox11.Size = New System.Drawing.Size(60, 19)
         Me.TextBox11.TabIndex = 1
-        Me.TextBox11.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label14
         '
@@ -671,7 +659,6 @@ Partial Class frmMain
         Me.TextBox12.Name = "TextBox12"
         Me.TextBox12.Size = New System.Drawing.Size(60, 19)
         Me.TextBox12.TabIndex = 3
-        Me.TextBox12.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label15
         '
@@ -687,7 +674,6 @@ Partial Class frmMain
         Me.TextBox13.Name = "TextBox13"
         Me.TextBox13.Size = New System.Drawing.Size(60, 19)
         Me.TextBox13.TabIndex = 5
-        Me.TextBox13.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label16
         '
@@ -703,7 +689,6 @@ Partial Class frmMain
         Me.TextBox14.Name = "TextBox14"
         Me.TextBox14.Size = New System.Drawing.Size(60, 19)
         Me.TextBox14.TabIndex = 7
-        Me.TextBox14.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label17
         '
@@ -719,7 +704,6 @@ Partial Class frmMain
         Me.TextBox15.Name = "TextBox15"
         Me.TextBox15.Size = New System.Drawing.Size(60, 19)
         Me.TextBox15.TabIndex = 9
-        Me.TextBox15.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label18
         '
@@ -735,7 +719,6 @@ Partial Class frmMain
         Me.TextBox16.Name = "TextBox16"
         Me.TextBox16.Size = New System.Drawing.Size(60, 19)
         Me.TextBox16.TabIndex = 11
-        Me.TextBox16.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label19
         '
@@ -751,7 +734,6 @@ Partial Class frmMain
         Me.TextBox17.Name = "TextBox17"
         Me.TextBox17.Size = New System.Drawing.Size(60, 19)
         Me.TextBox17.TabIndex = 13
-        Me.TextBox17.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label20
         '
@@ -767,7 +749,6 @@ Partial Class frmMain
         Me.TextBox18.Name = "TextBox18"
         Me.TextBox18.Size = New System.Drawing.Size(60, 19)
         Me.TextBox18.TabIndex = 15
-        Me.TextBox18.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label21
         '
@@ -783,7 +764,6 @@ Partial Class frmMain
         Me.TextBox19.Name = "TextBox19"
         Me.TextBox19.Size = New System.Drawing.Size(60, 19)
         Me.TextBox19.TabIndex = 17
-        Me.TextBox19.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label22
         '
@@ -799,7 +779,6 @@ Partial Class frmMain
         Me.TextBox20.Name = "TextBox20"
         Me.TextBox20.Size = New System.Drawing.Size(60, 19)
         Me.TextBox20.TabIndex = 19
-        Me.TextBox20.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label29
         '
@@ -815,7 +794,6 @@ Partial Class frmMain
         Me.TextBox21.Name = "TextBox21"
         Me.TextBox21.Size = New System.Drawing.Size(60, 19)
         Me.TextBox21.TabIndex = 21
-        Me.TextBox21.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label23
         '
@@ -831,7 +809,6 @@ Partial Class frmMain
         Me.TextBox22.Name = "TextBox22"
         Me.TextBox22.Size = New System.Drawing.Size(60, 19)
         Me.TextBox22.TabIndex = 23
-        Me.TextBox22.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label24
         '
@@ -847,7 +824,6 @@ Partial Class frmMain
         Me.TextBox23.Name = "TextBox23"
         Me.TextBox23.Size = New System.Drawing.Size(60, 19)
         Me.TextBox23.TabIndex = 25
-        Me.TextBox23.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label25
         '
@@ -863,7 +839,6 @@ Partial Class frmMain
         Me.TextBox24.Name = "TextBox24"
         Me.TextBox24.Size = New System.Drawing.Size(60, 19)
         Me.TextBox24.TabIndex = 27
-        Me.TextBox24.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label26
         '
@@ -879,7 +854,6 @@ Partial Class frmMain
         Me.TextBox25.Name = "TextBox25"
         Me.TextBox25.Size = New System.Drawing.Size(60, 19)
         Me.TextBox25.TabIndex = 29
-        Me.TextBox25.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label27
         '
@@ -895,7 +869,6 @@ Partial Class frmMain
         Me.TextBox26.Name = "TextBox26"
         Me.TextBox26.Size = New System.Drawing.Size(60, 19)
         Me.TextBox26.TabIndex = 31
-        Me.TextBox26.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label28
         '
@@ -911,7 +884,6 @@ Partial Class frmMain
         Me.TextBox27.Name = "TextBox27"
         Me.TextBox27.Size = New System.Drawing.Size(60, 19)
         Me.TextBox27.TabIndex = 33
-        Me.TextBox27.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label11
         '
@@ -996,7 +968,6 @@ Partial Class frmMain
         Me.TextBox28.Name = "TextBox28"
         Me.TextBox28.Size = New System.Drawing.Size(60, 19)
         Me.TextBox28.TabIndex = 3
-        Me.TextBox28.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label33
         '
@@ -1012,7 +983,6 @@ Partial Class frmMain
         Me.TextBox29.Name = "TextBox29"
         Me.TextBox29.Size = New System.Drawing.Size(60, 19)
         Me.TextBox29.TabIndex = 5
-        Me.TextBox29.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label34
         '
@@ -1028,7 +998,6 @@ Partial Class frmMain
         Me.TextBox30.Name = "TextBox30"
         Me.TextBox30.Size = New System.Drawing.Size(60, 19)
         Me.TextBox30.TabIndex = 7
-        Me.TextBox30.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label35
         '
@@ -1044,7 +1013,6 @@ Partial Class frmMain
         Me.TextBox31.Name = "TextBox31"
         Me.TextBox31.Size = New System.Drawing.Size(60, 19)
         Me.TextBox31.TabIndex = 9
-        Me.TextBox31.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label36
         '
@@ -1060,7 +1028,6 @@ Partial Class frmMain
         Me.TextBox32.Name = "TextBox32"
         Me.TextBox32.Size = New System.Drawing.Size(70, 19)
         Me.TextBox32.TabIndex = 1
-        Me.TextBox32.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label37
         '
@@ -1076,7 +1043,6 @@ Partial Class frmMain
         Me.TextBox33.Name = "TextBox33"
         Me.TextBox33.Size = New System.Drawing.Size(70, 19)
         Me.TextBox33.TabIndex = 3
-        Me.TextBox33.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label39
         '
@@ -1092,7 +1058,6 @@ Partial Class frmMain
         Me.TextBox35.Name = "TextBox35"
         Me.TextBox35.Size = New System.Drawing.Size(70, 19)
         Me.TextBox35.TabIndex = 5
-        Me.TextBox35.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label40
         '
@@ -1108,7 +1073,6 @@ Partial Class frmMain
         Me.TextBox36.Name = "TextBox36"
         Me.TextBox36.Size = New System.Drawing.Size(70, 19)
         Me.TextBox36.TabIndex = 7
-        Me.TextBox36.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label41
         '
@@ -1124,7 +1088,6 @@ Partial Class frmMain
         Me.TextBox37.Name = "TextBox37"
         Me.TextBox37.Size = New System.Drawing.Size(70, 19)
         Me.TextBox37.TabIndex = 9
-        Me.TextBox37.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label42
         '
@@ -1140,7 +1103,6 @@ Partial Class frmMain
         Me.TextBox38.Name = "TextBox38"
         Me.TextBox38.Size = New System.Drawing.Size(70, 19)
         Me.TextBox38.TabIndex = 11
-        Me.TextBox38.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label43
         '
@@ -1156,7 +1118,6 @@ Partial Class frmMain
         Me.TextBox39.Name = "TextBox39"
         Me.TextBox39.Size = New System.Drawing.Size(70, 19)
         Me.TextBox39.TabIndex = 13
-        Me.TextBox39.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Label44
         '
@@ -1172,7 +1133,6 @@ Partial Class frmMain
         Me.TextBox40.Name = "TextBox40"
         Me.TextBox40.Size = New System.Drawing.Size(70, 19)
         Me.TextBox40.TabIndex = 15
-        Me.TextBox40.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'Button1
         '
