@@ -81,6 +81,7 @@ Public Class FileTests
         Dim bad = TempFile("j12bad.dat", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02  7")
         Dim one = TempFile("j12one.dat", "40  1.5  0.1  0.25  0.02")
         Dim points = GetType(frmPlot).GetField("XYExpstore", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim stored = Function() CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)()
         RunMain(Sub(f)
                     Reply(bad)
                     f.Button9.PerformClick()
@@ -91,16 +92,16 @@ Public Class FileTests
                     Assert.True(f.CheckBox3.Enabled AndAlso f.CheckBox3.Checked)
                     Calculate(f)
                     f.Button6.PerformClick()
-                    Assert.Equal({10, 1.2, 0.1, -0.1, 20, 0.8, 0.05, -0.05}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    Assert.Equal({10, 1.2, 0.1, -0.1, 20, 0.8, 0.05, -0.05}, stored())
                     f.Button7.PerformClick()
-                    Assert.Equal({10, -999, 1, -1, 20, 0.3, 0.02, -0.02}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    Assert.Equal({10, -999, 1, -1, 20, 0.3, 0.02, -0.02}, stored())
                     ' A file of one point (NExpmax = 0) reaches both plots too.
                     Reply(one)
                     f.Button9.PerformClick()
                     f.Button6.PerformClick()
-                    Assert.Equal({40, 1.5, 0.1, -0.1}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    Assert.Equal({40, 1.5, 0.1, -0.1}, stored())
                     f.Button7.PerformClick()
-                    Assert.Equal({40, 0.25, 0.02, -0.02}, CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)())
+                    Assert.Equal({40, 0.25, 0.02, -0.02}, stored())
                 End Sub)
     End Sub
 End Class
