@@ -218,7 +218,10 @@ Partial Public Class frmMain
         Dim PcAmpR(NTHdim, 2, NSdim, NSdim), PcAmpI(NTHdim, 2, NSdim, NSdim) As Double
 
         ' ReDim without Preserve resizes and zeroes the result arrays on every run, so nothing is
-        ' left from the previous calculation.
+        ' left from the previous calculation, and the outputs stay off until this run succeeds.
+        For Each c As Control In {Button2, Button3, Button4, Button5, Button6, Button7, CheckBox2, ComboBox5}
+            c.Enabled = False
+        Next
         ReDim ThetaD(NTHdim)
         ReDim VVV(NRdim), WWW(NRdim), VCL(NRdim), VVS(NRdim), WWS(NRdim)
         ReDim SmatR(Ldim, NSdim), SmatI(Ldim, NSdim), SMabs(Ldim, NSdim)

@@ -64,6 +64,10 @@ Public Class MainWindowTests
                     For l = 0 To 24
                         Assert.Equal(If(l Mod 2 = 0, 1.0, 0.0), f.SMabs(l, 0), 3)
                     Next
+                    ' A failed run after a good one leaves no output enabled on the zeroed results.
+                    f.TextBox36.Text = "200"
+                    f.Button1.PerformClick()
+                    Assert.False(f.Button2.Enabled OrElse f.Button7.Enabled OrElse f.ComboBox5.Enabled)
                 End Sub)
     End Sub
 
