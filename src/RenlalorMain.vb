@@ -19,6 +19,8 @@ Module RenlalorMain
     Public FParaName As String   '入力パラメータファイル
 
     Public Sub Main()
+        ' Numbers are shown and saved with "." as the decimal point, the only one that Val reads.
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         IniRead()
         ' IniRead must come first so that an LmaxFacLog from the INI sizes FacLog before CalFacLog
         ' fills it.
@@ -313,11 +315,11 @@ Module RenlalorMain
         Else
             ' The parametric terms below add with +=, so the arrays must start from zero or from
             ' the file values.
-            Array.Clear(VVV, 0, NR3)
-            Array.Clear(WWW, 0, NR3)
-            Array.Clear(VVS, 0, NR3)
-            Array.Clear(WWS, 0, NR3)
-            Array.Clear(VCL, 0, NR3)
+            Array.Clear(VVV, 0, NR3 + 1)
+            Array.Clear(WWW, 0, NR3 + 1)
+            Array.Clear(VVS, 0, NR3 + 1)
+            Array.Clear(WWS, 0, NR3 + 1)
+            Array.Clear(VCL, 0, NR3 + 1)
         End If
 
         'パラメータから求められるポテンシャル

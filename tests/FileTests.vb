@@ -13,6 +13,8 @@ Public Class FileTests
     Public Sub J14_J13_SavedParametersReadBackIntoEveryField()
         Dim par = Path.Combine(Path.GetTempPath(), "j14.par")
         File.Delete(par)
+        ' On a system whose decimal separator is a comma too.
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
         RunMain(Sub(f)
                     f.TextBox1.Text = "2"
                     f.TextBox3.Text = "1"
