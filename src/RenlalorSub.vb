@@ -1071,7 +1071,7 @@ LBct00:
         ElseIf Z = 0 Then
             ' neutron
             Elements = " n"
-        ElseIf Z > 0 And Z < n Then
+        ElseIf Z > 0 And Z <= n Then
             ' Symbol Z occupies characters 2Z-1 and 2Z. For example, Z=6 reads characters 11-12.
             Elements = Mid(" HHeLiBe B C N O FNeNaMgAlSi P SClAr KCaScTi VCrMnFeCoNiCuZnGaGeAsSeBrKrRbSr YZrNbMoTcRuRhPdAgCdInSnSbTe IXeCsBaLaCePrNdPmSmEuGdTbDyHoErTmYbLuHfTa WReOsIrPtAuHgTlPbBiPoAtRnFrRaAcThPa UNpPuAmCmBkCfEsFmMdNoLrRfDbSgBhHsMtDsRgCnNhFlMcLvTsOg", 2 * Z - 2 + 1, 2)
             ' Z= 1 2 3 4 5 6 7 8 9 10 11 12 13 14 15 16 17 18 19 20

@@ -58,9 +58,8 @@ Partial Public Class frmMain
             ' The arrays are reallocated before parsing, so an earlier potential is dropped even
             ' if this file then fails. blFPotOn stays False on every failed path.
             ReDim RRfile(NRdim), VWfile(NRdim, 3)
-            ' Lines are split on CR+LF only, so a file with bare LF line ends arrives as a single
-            ' line.
-            Dim lines As String() = Split(inpstr, vbCrLf)
+            ' Lines end in CR+LF or in a bare LF.
+            Dim lines As String() = Regex.Split(inpstr, "\r?\n")
             Dim np As Integer = -1
             Dim i As Integer
             For Each line1 In lines
@@ -167,7 +166,10 @@ Partial Public Class frmMain
                 Exit Sub
             End Try
             ReDim XExpdata(NExpdim, 3), PExpdata(NExpdim, 3)
-            Dim lines As String() = Split(inpstr, vbCrLf)
+            ' Until this file has loaded whole, there are no data to show.
+            CheckBox3.Enabled = False
+            CheckBox3.Checked = False
+            Dim lines As String() = Regex.Split(inpstr, "\r?\n")
             NExpmax = -1
             For Each line1 In lines
                 line1 = Trim(line1)
@@ -232,14 +234,14 @@ Partial Public Class frmMain
         ' 10 by the 11-slot buffer. Callers treat it as a column count, so a line of 5 numbers
         ' returns 4.
         nXmax = Math.Min(comps.Length - 1, Xdata.Length - 1)
-        Array.Clear(Xdata, 0, nXmax)
+        Array.Clear(Xdata, 0, Xdata.Length)
         For ic As Integer = 0 To nXmax
             ' Val reads only the leading numeric part and yields 0 for text such as the "--"
             ' labels. It always takes "." as the decimal point, whatever the culture.
             Xdata(ic) = Val(comps(ic))
         Next
-        ' The raw first token is also returned, which is how quoted file names reach the parameter
-        ' reader.
+        ' The raw first token is also returned, which is how unquoted file names reach the
+        ' parameter reader.
         Xstr0 = Trim(comps(0))
     End Sub
 
@@ -318,7 +320,7 @@ Partial Public Class frmMain
                 End If
                 Exit Sub
             End Try
-            Dim lines As String() = Split(inpstr, vbCrLf)
+            Dim lines As String() = Regex.Split(inpstr, "\r?\n")
             Dim np As Integer = 0
             For Each line1 In lines
                 line1 = Trim(line1)
@@ -359,11 +361,11 @@ Partial Public Class frmMain
                         Case 14 'THmin, THmax, THdel
                             THmin = Sdata(0) : THmax = Sdata(1) : THdel = Sdata(2)
                         Case 15 'FPotName
-                            ' The name is the first whitespace-separated token with its enclosing
-                            ' double quotes stripped.
-                            FPotName = Xstr0.Trim(ChrW(&H22)) : Console.WriteLine(FPotName)
+                            ' A name in double quotes is taken whole, blanks and all; else the first
+                            ' whitespace-separated token.
+                            FPotName = If(line1.StartsWith(ChrW(&H22)), Split(line1, ChrW(&H22))(1), Xstr0) : Console.WriteLine(FPotName)
                         Case 16 'FExpName
-                            FExpName = Xstr0.Trim(ChrW(&H22)) : Console.WriteLine(FExpName)
+                            FExpName = If(line1.StartsWith(ChrW(&H22)), Split(line1, ChrW(&H22))(1), Xstr0) : Console.WriteLine(FExpName)
                         Case 0
                     End Select
                     np += 1
@@ -393,7 +395,7 @@ Partial Public Class frmMain
             deffn = sfd1.FileName
             ' False overwrites an existing file rather than appending.
             Using sw As New StreamWriter(deffn, False)
-                ' CR+LF on every system, as the reader splits lines on it.
+                ' CR+LF on every system, which the readers split on as they do a bare LF.
                 sw.NewLine = vbCrLf
                 ' Lines starting with "*" are comments that the reader skips.
                 sw.WriteLine("* RENLALOR parameter file: (" + DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss") + ")")

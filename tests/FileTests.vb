@@ -104,6 +104,10 @@ Public Class FileTests
                     Assert.Equal({40, 1.5, 0.1, -0.1}, stored())
                     f.Button7.PerformClick()
                     Assert.Equal({40, 0.25, 0.02, -0.02}, stored())
+                    ' A file that then fails leaves no data to show.
+                    Reply(bad)
+                    f.Button9.PerformClick()
+                    Assert.False(f.CheckBox3.Enabled OrElse f.CheckBox3.Checked)
                 End Sub)
     End Sub
 End Class

@@ -68,7 +68,7 @@ Friend Module Ui
         Return Application.OpenForms.OfType(Of T)().Last()
     End Function
 
-    ''' <summary>Writes lines to a file in the temp folder, ended by CR+LF as the readers want.</summary>
+    ''' <summary>Writes lines to a file in the temp folder, ended by CR+LF as the save writes them.</summary>
     Function TempFile(name As String, ParamArray lines() As String) As String
         Dim p = Path.Combine(Path.GetTempPath(), name)
         File.WriteAllText(p, String.Join(vbCrLf, lines) & vbCrLf)
