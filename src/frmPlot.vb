@@ -155,7 +155,9 @@ Public Class frmPlot
         Dim i, k As Integer
 
         ' The bitmap is sized to the current picture box, so a redraw after resize fills the new
-        ' area.
+        ' area. A box shrunk to nothing gets no bitmap, and the next resize redraws.
+        If PictureBox1.Width <= 0 OrElse PictureBox1.Height <= 0 Then Pen0.Dispose() : Return
+        If canvas IsNot Nothing Then canvas.Dispose()
         canvas = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         Dim g As Graphics = System.Drawing.Graphics.FromImage(canvas)
 
@@ -188,29 +190,29 @@ Public Class frmPlot
             MessageBox.Show("Error: Xmin >= Xmax", "Error in Plot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             TextBox1.Text = XYaxis(0, 0)
             TextBox2.Text = XYaxis(1, 0)
-            Return
+            g.Dispose() : Pen0.Dispose() : Return
         End If
         If Ymin >= Ymax Then
             MessageBox.Show("Error: Ymin >= Ymax", "Error in Plot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             TextBox4.Text = XYaxis(0, 1)
             TextBox5.Text = XYaxis(1, 1)
-            Return
+            g.Dispose() : Pen0.Dispose() : Return
         End If
         If Xdel <= 0 Then
             MessageBox.Show("Error: X-step <= 0", "Error in Plot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             TextBox3.Text = XYaxis(2, 0)
-            Return
+            g.Dispose() : Pen0.Dispose() : Return
         End If
         If Ydel <= 0 Then
             MessageBox.Show("Error: Y-step <= 0", "Error in Plot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             TextBox6.Text = XYaxis(2, 1)
-            Return
+            g.Dispose() : Pen0.Dispose() : Return
         End If
         If gKind = 2 And (Ymin <= 0 Or Ymax <= 0) Then
             MessageBox.Show("Error: Log Scale but Ymin<= 0 or Ymax<= 0", "Error in Plot", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             TextBox4.Text = XYaxis(0, 1)
             TextBox5.Text = XYaxis(1, 1)
-            Return
+            g.Dispose() : Pen0.Dispose() : Return
         End If
 
         ' Values are saved only after every check passes, so they serve as the fallback for the
@@ -237,6 +239,7 @@ Public Class frmPlot
         g.SetClip(New Rectangle(XminRnd, yminRnd, Cwidth, Cheight))
 
         If blExpdata = True Then     '####  実験値の表示  ########
+            Pen0.Dispose()
             Pen0 = New System.Drawing.Pen(System.Drawing.Color.Black, 1)  'PEN
             Dim NMARK As Integer = 6
             If gKind = 1 Then
@@ -272,6 +275,7 @@ Public Class frmPlot
         End If
 
         For k = 0 To Kmax        '### 線の描画
+            Pen0.Dispose()
             Pen0 = New System.Drawing.Pen(LColorstore(k), LWidthstore(k))  'PEN
             If gKind = 1 Then    'linear
                 Kx = Xoffset + xycal(XXstore(0, k) * Xfac)
@@ -579,13 +583,13 @@ Public Class frmPlot
         End If
 
         '座標目盛り作成
-        kosu = CInt(Fix((Xmax - Xmin0) / Xdel + 0.001))      'メモリ数
+        kosu = CInt(Fix(Math.Min((Xmax - Xmin0) / Xdel + 0.001, 101)))      'メモリ数
         ' The 0.001 keeps a tick that lands on Xmax despite float error: 0.3 / 0.1 is
         ' 2.9999999999999996, which becomes 3. Above 100 ticks, PlotFrame returns after XYfact is
         ' set, so Plot still draws the curves.
         If kosu > 100 Then
             MessageBox.Show("Error: kosuX > 100", "Error in PlotFrame", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Return
+            Pen0.Dispose() : Font1.Dispose() : Brush1.Dispose() : Return
         End If
         For i = 0 To kosu
             Xval = Xmin0 + Xdel * i                             'Xメモリ値
@@ -604,10 +608,10 @@ Public Class frmPlot
 
 
         If gKind = 1 Then     ' Linear
-            kosu = CInt(Fix((Ymax - Ymin0) / Ydel + 0.001))
+            kosu = CInt(Fix(Math.Min((Ymax - Ymin0) / Ydel + 0.001, 101)))
             If kosu > 100 Then
                 MessageBox.Show("Error: kosuY > 100", "Error in PlotFrame", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Return
+                Pen0.Dispose() : Font1.Dispose() : Brush1.Dispose() : Return
             End If
             For j = 0 To kosu
                 Yval = Ymin0 + Ydel * j
@@ -633,7 +637,7 @@ Public Class frmPlot
             kosu = (LOGYmax - LOGYmin)
             If kosu > 100 Then
                 MessageBox.Show("Error: kosuY > 100", "Error in PlotFrame", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Return
+                Pen0.Dispose() : Font1.Dispose() : Brush1.Dispose() : Return
             End If
             Do Until Ymin0 > Ymax
                 Yval = Ymin0                  'Y-value

@@ -161,6 +161,9 @@ Public Class ResultWindowTests
                     Assert.Equal(2, Curves(p))
                     p.btnCopy.PerformClick()
                     Assert.True(Clipboard.ContainsImage())
+                    ' Shrunk until the picture has no height, the window redraws nothing and throws nothing.
+                    p.Height = 100
+                    Assert.Equal(0, p.PictureBox1.Height)
                 End Sub)
     End Sub
 
