@@ -240,9 +240,9 @@ Partial Public Class frmMain
             ' labels. It always takes "." as the decimal point, whatever the culture.
             Xdata(ic) = Val(comps(ic))
         Next
-        ' The raw first token is also returned, which is how unquoted file names reach the
-        ' parameter reader.
-        Xstr0 = Trim(comps(0))
+        ' The first token is also returned, which is how file names reach the parameter reader. A
+        ' name in double quotes is returned whole, blanks and all, without its quotes.
+        Xstr0 = If(Linestr.StartsWith(ChrW(&H22)), Split(Linestr, ChrW(&H22))(1), Trim(comps(0)))
     End Sub
 
     Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
@@ -361,11 +361,10 @@ Partial Public Class frmMain
                         Case 14 'THmin, THmax, THdel
                             THmin = Sdata(0) : THmax = Sdata(1) : THdel = Sdata(2)
                         Case 15 'FPotName
-                            ' A name in double quotes is taken whole, blanks and all; else the first
-                            ' whitespace-separated token.
-                            FPotName = If(line1.StartsWith(ChrW(&H22)), Split(line1, ChrW(&H22))(1), Xstr0) : Console.WriteLine(FPotName)
+                            ' ReadLine has already taken a quoted name whole and without its quotes.
+                            FPotName = Xstr0 : Console.WriteLine(FPotName)
                         Case 16 'FExpName
-                            FExpName = If(line1.StartsWith(ChrW(&H22)), Split(line1, ChrW(&H22))(1), Xstr0) : Console.WriteLine(FExpName)
+                            FExpName = Xstr0 : Console.WriteLine(FExpName)
                         Case 0
                     End Select
                     np += 1
