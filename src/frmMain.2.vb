@@ -209,13 +209,13 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim EKconst, EScat, ReactionE As Double
-        Dim NTHstart As Integer
+        Dim Rmass, FFMM, ZZHCAL As Double
+        Dim Ident As Integer
         Dim Error1 As Boolean
-        Dim SPAM(Ldim) As Double
-        Dim FtotR(NTHdim, 2), FtotI(NTHdim, 2) As Double
-        Dim DcAmpR(NTHdim, Ldim, Mdim), DcAmpI(NTHdim, Ldim, Mdim) As Double
-        Dim PcAmpR(NTHdim, 2, NSdim, NSdim), PcAmpI(NTHdim, 2, NSdim, NSdim) As Double
+        Dim SigmaL(Ldim) As Double
+        Dim FCLR(NTHdim, 2), FCLI(NTHdim, 2) As Double
+        Dim PLM(NTHdim, Ldim, Mdim), QLM(NTHdim, Ldim, Mdim) As Double
+        Dim FampR(NTHdim, 2, NSdim, NSdim), FampI(NTHdim, 2, NSdim, NSdim) As Double
 
         ' ReDim without Preserve resizes and zeroes the result arrays on every run, so nothing is
         ' left from the previous calculation, and the outputs stay off until this run succeeds.
@@ -232,26 +232,26 @@ Partial Public Class frmMain
         ' Ready derives Ecm, Fkay, Eta, NRmax, NTHmax and ThetaD from the inputs. Everything after
         ' this depends on those values, so ParmRead must come first.
         Ready(Pmass, Tmass, Pzz, Tzz, Pspin, Rmax, DR, Lmax, THmin, THmax, THdel, KntlE,
-              EKconst, EScat, ReactionE, NTHstart, Ldel, Elab, Ecm, Fkay, Eta, NRmax, NTHmax, ThetaD, Error1)
+              Rmass, FFMM, ZZHCAL, Ident, Ldel, Elab, Ecm, Fkay, Eta, NRmax, NTHmax, ThetaD, Error1)
         If Error1 Then Exit Sub
 
         ' Shows the derived values only now that Ready has computed them.
         BParmToText(1)
 
         'Parameters->Potential
-        PotCal(Pmass, Tmass, KRadType, PParm, DR, NRmax, Pspin, Ecm, Lmax, ReactionE, KSOType, KCouType, blFPotOn, blFPotOnly,
+        PotCal(Pmass, Tmass, KRadType, PParm, DR, NRmax, Pspin, Ecm, Lmax, ZZHCAL, KSOType, KCouType, blFPotOn, blFPotOnly,
                DRPfile, NRPfile, VWfile, VVV, WWW, VCL, VVS, WWS, Error1)
         If Error1 Then Exit Sub
 
 
         '読み込みもあり
-        Scat(Pspin, Lmin, Lmax, Ldel, EScat, Fkay, Ecm, Eta, DR, NRmax, VVV, WWW, VCL, VVS, WWS, SmatR, SmatI, SMabs, Error1)
+        Scat(Pspin, Lmin, Lmax, Ldel, FFMM, Fkay, Ecm, Eta, DR, NRmax, VVV, WWW, VCL, VVS, WWS, SmatR, SmatI, SMabs, Error1)
         If Error1 Then Exit Sub
 
         'S mat-> Sc Amp
-        SctAmp(Pspin, Fkay, Eta, NTHstart, KntlNF, Lmax, NTHmax, ThetaD,
-             SmatR, SmatI, SPAM, FtotR, FtotI, DcAmpR, DcAmpI, PcAmpR, PcAmpI, ReacX, TotELX)
-        XscPol(Pspin, NTHmax, KntlNF, KntlNFPol, PcAmpR, PcAmpI, FtotR, FtotI, AXsc, RXsc, RutX, Pol)
+        SctAmp(Pspin, Fkay, Eta, Ident, KntlNF, Lmax, NTHmax, ThetaD,
+             SmatR, SmatI, SigmaL, FCLR, FCLI, PLM, QLM, FampR, FampI, ReacX, TotELX)
+        XscPol(Pspin, NTHmax, KntlNF, KntlNFPol, FampR, FampI, FCLR, FCLI, AXsc, RXsc, RutX, Pol)
 
         ' The output buttons are enabled only after the whole chain finishes without Error1.
         Button2.Enabled = True
