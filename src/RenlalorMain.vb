@@ -260,15 +260,15 @@ Module RenlalorMain
         If ASO <= 0 Then ASO = 0.5
         If AWSO <= 0 Then AWSO = 0.5
 
-        Dim cLAWI0 As Double = Tmass ^ (1 / 3)
-        Dim cLAWI = Pmass ^ (1 / 3)
-        Dim RADA = cLAWI0
+        Dim AlphaT As Double = Tmass ^ (1 / 3)
+        Dim AlphaP = Pmass ^ (1 / 3)
+        Dim RADA = AlphaT
         ' KRadType 0 scales radii by At^(1/3), 1 by At^(1/3)+Ap^(1/3), and 2 takes them as given
         ' in fm. Any other value keeps At^(1/3).
         If KRadType = 0 Then
-            RADA = cLAWI0
+            RADA = AlphaT
         ElseIf KRadType = 1 Then
-            RADA = cLAWI0 + cLAWI
+            RADA = AlphaT + AlphaP
         ElseIf KRadType = 2 Then
             RADA = 1
         End If
@@ -408,8 +408,8 @@ Module RenlalorMain
             Case 1     '------ Folded Coulomb ------
                 ' Both folded radii use their own mass scaling and ignore KRadType. The Max keeps
                 ' them positive for the divisions by BA3*BB3.
-                Dim RA = RC * cLAWI0
-                Dim AA = AC * cLAWI
+                Dim RA = RC * AlphaT
+                Dim AA = AC * AlphaP
                 Dim RA1, RA2 As Double
                 Dim SMA1, DIFA, BA2, BA3, BA4, BA5, BA6, BB2, BB3, BB4, BB5, BB6 As Double
                 Dim BZ3, BZ4, BZ6 As Double
@@ -491,13 +491,13 @@ Module RenlalorMain
                     ByVal VVV() As Double, ByVal WWW() As Double, ByVal VCL() As Double, ByVal VVS() As Double, ByVal WWS() As Double,
                     ByRef SmatR(,) As Double, ByRef SmatI(,) As Double, ByRef SMabs(,) As Double, ByRef blErrChk As Boolean)
 
-        Dim FLCX(Ldim), FLDX(Ldim), GLCX(Ldim), GLDX(Ldim) As Double
-        Dim FskayL As Double = DR * Fkay
-        Dim RHOMAX = FskayL * NRmax
-        Dim FL, GL, FV, GV As Double
+        Dim FLCX(Ldim), GLCX(Ldim), FLDX(Ldim), GLDX(Ldim) As Double
+        Dim DRHO As Double = DR * Fkay
+        Dim RHOMAX = DRHO * NRmax
+        Dim FL, FV, GL, GV As Double
         Dim LL As Integer
         Dim SMR, SMI, Sabs As Double
-        RenlalorSub.CoulFn(ETA, RHOMAX, FskayL, Lmax, FLCX, FLDX, GLCX, GLDX)
+        RenlalorSub.CoulFn(ETA, RHOMAX, DRHO, Lmax, FLCX, GLCX, FLDX, GLDX)
 
         Dim FS = PSPIN
         Dim NSmax As Integer = Int(FS * 2 + 0.1)
@@ -515,8 +515,8 @@ Module RenlalorMain
         For L = Lmin To Lmax Step Ldel
             LL = L
             FL = FLCX(LL)
-            FV = FLDX(LL)
             GL = GLCX(LL)
+            FV = FLDX(LL)
             GV = GLDX(LL)
 
             For JS = 0 To NSmax           'にしてるが，コードとしてはスピン空間の基底をループしているだけ．
@@ -525,7 +525,7 @@ Module RenlalorMain
                 Dim FJ = LL - FS + JS
 
                 If FJ >= Math.Abs(LL - FS) - 0.1 Then
-                    Call FoxGdw(LL, FS, FJ, FFMM, Fkay, ECM, DR, NRmax, FL, GL, FV, GV, VVV, WWW, VCL, VVS, WWS, SMR, SMI, Sabs)
+                    Call FoxGdw(LL, FS, FJ, FFMM, Fkay, ECM, DR, NRmax, FL, FV, GL, GV, VVV, WWW, VCL, VVS, WWS, SMR, SMI, Sabs)
                     SmatR(LL, JS) = SMR
                     SmatI(LL, JS) = SMI
                     SMabs(LL, JS) = Sabs
