@@ -22,11 +22,11 @@ Partial Public Class frmMain
     Private Sub GlobalOP(ByVal index As Integer)
         Dim V0, R0, a0 As Double               'Real Parameters
         Dim W0, Wr, Wsr, Wp, Wpr, Wpsr As Double   'Imaginary parameters
-        Dim Rso As Double
-        Dim Rc, Rcsc, Rcp As Double
+        Dim Rc As Double
+        Dim Rso, aso, Vso0 As Double
         Dim AlphaT As Double
         Dim AlphaC As Double
-        Dim rws, rwsp, rc12 As Double
+        Dim Rwso, awso, Wso0 As Double
         Dim Vso As Double
 
         Dim index2 As Integer = index  'Global index for different cases
@@ -86,13 +86,13 @@ Partial Public Class frmMain
                 End If
                 R0 = 1.17
                 a0 = 0.75
-                Rcp = 6.2
-                Rc = 1.01
-                Rcsc = 0.75
+                Vso0 = 6.2
+                Rso = 1.01
+                aso = 0.75
 
-                rws = Rc
-                rwsp = Rcsc
-                rc12 = 0
+                Rwso = Rso
+                awso = aso
+                Wso0 = 0
 
                 ' Pzz > 0 selects proton terms: a Coulomb correction 0.4*Z/A^(1/3) and a plus sign
                 ' on the asymmetry term. Neutrons get the minus sign.
@@ -107,7 +107,7 @@ Partial Public Class frmMain
                     Wp = (11.8 - 0.25 * Elab) + 12 * AlphaC
                     If Wp < 0 Then Wp = 0
 
-                    Rso = (1.123 * AlphaT + (2.352 / AlphaT) - (2.07 / Tmass)) / AlphaT
+                    Rc = (1.123 * AlphaT + (2.352 / AlphaT) - (2.07 / Tmass)) / AlphaT
                 Else
                     V0 = (56.3 - 0.32 * Elab) - 24 * AlphaC
                     W0 = (0.22 * Elab) - 1.56
@@ -116,7 +116,7 @@ Partial Public Class frmMain
                     Wsr = 0.58
                     Wp = (13 - 0.25 * Elab) - 12 * AlphaC
                     If Wp < 0 Then Wp = 0
-                    Rso = R0
+                    Rc = R0
 
                 End If
                 Wpr = Wr
@@ -153,16 +153,16 @@ Partial Public Class frmMain
                 Wpr = Wr
                 Wpsr = Wsr
 
-                Rso = R0
-
-
-                rws = R0
-                rwsp = a0
-                rc12 = 0
-
                 Rc = R0
-                Rcsc = a0
-                Rcp = 5.5
+
+
+                Rwso = R0
+                awso = a0
+                Wso0 = 0
+
+                Rso = R0
+                aso = a0
+                Vso0 = 5.5
                 If Pzz > 0 Then
                     V0 = 60 + 0.4 * Tzz / AlphaT + 27 * AlphaC - 0.3 * Ecm
                     Wp = Wp + 10 * AlphaC
@@ -189,14 +189,14 @@ Partial Public Class frmMain
                 Wpr = Wr
                 Wpsr = Wsr
 
-                Rso = 1.25
-                Rcp = 6.04
-                Rc = 1.064
-                Rcsc = 0.78
+                Rc = 1.25
+                Vso0 = 6.04
+                Rso = 1.064
+                aso = 0.78
 
-                rws = Rc
-                rwsp = Rcsc
-                rc12 = 0
+                Rwso = Rso
+                awso = aso
+                Wso0 = 0
                 If Pzz > 0 Then
                     V0 = (49.9 - 0.22 * Elab) + 0.4 * Tzz / AlphaT + 26.4 * AlphaC
                     Wp = (4.2 - 0.05 * Elab) + 15.5 * AlphaC
@@ -221,12 +221,12 @@ Partial Public Class frmMain
                 Wsr = 0.557 - 0.462 / Math.Sqrt(Tmass)
                 Wpr = 1.282
                 Wpsr = 0.512
-                Rc = 1.103
-                Rcsc = 0.56
-                rws = 1.364
-                rwsp = 0.632
+                Rso = 1.103
+                aso = 0.56
+                Rwso = 1.364
+                awso = 0.632
 
-                Rso = R0
+                Rc = R0
 
                 If (Elab <= 40) Then
                     V0 = 52.56 - 0.31 * Elab
@@ -250,18 +250,18 @@ Partial Public Class frmMain
                 End If
                 If W0 < 0 Then W0 = 0
                 Wp = 10.85 - 0.157 * Elab
-                Rcp = 5.767 - 0.015 * Elab
+                Vso0 = 5.767 - 0.015 * Elab
                 If Pzz > 0 Then
                     V0 = V0 + Vso * AlphaC + Delta
                     Wp = Wp + 14.94 * AlphaC - 1.3
-                    Rcp = Rcp - 2 * AlphaC
+                    Vso0 = Vso0 - 2 * AlphaC
                 Else
                     V0 = V0 - Vso * AlphaC
                     Wp = Wp - 14.94 * AlphaC
-                    Rcp = Rcp + 2 * AlphaC
+                    Vso0 = Vso0 + 2 * AlphaC
                 End If
                 If Wp < 0 Then Wp = 0
-                rc12 = 0.791 - 0.018 * Elab
+                Wso0 = 0.791 - 0.018 * Elab
                 KCouType = 0
                 KSOType = 0
                 KRadType = 0
@@ -277,18 +277,18 @@ Partial Public Class frmMain
                 Wsr = 0.69
                 Wpr = Wr
                 Wpsr = Wsr
-                Rc = 1.34 - 1.2 / AlphaT
-                Rcsc = 0.63
-                rws = Rc
-                rwsp = Rcsc
-                Rso = 1.24 + 0.12 / AlphaT
+                Rso = 1.34 - 1.2 / AlphaT
+                aso = 0.63
+                Rwso = Rso
+                awso = aso
+                Rc = 1.24 + 0.12 / AlphaT
                 V0 = 52.9
                 Vso = 13.1
                 RDelta = -0.299
                 If Pzz > 0 Then
                     ' For protons the energy is reduced by this Coulomb term before use in V0, W0
                     ' and Wp.
-                    Elab1 = 1.73 * Tzz / (Rso * AlphaT)
+                    Elab1 = 1.73 * Tzz / (Rc * AlphaT)
                 Else
                     Elab1 = 0
                 End If
@@ -312,8 +312,8 @@ Partial Public Class frmMain
                     Wp = (Wp - SC * AlphaC) / RcExp
 
                 End If
-                Rcp = 5.9
-                rc12 = 0
+                Vso0 = 5.9
+                Wso0 = 0
                 KCouType = 0
                 KSOType = 0
                 KRadType = 0
@@ -330,13 +330,13 @@ Partial Public Class frmMain
                 Wr = R0
                 Wsr = a0
                 Wpr = 1.3424 - 0.01585 * AlphaT
-                Rc = 1.1854 - 0.647 / AlphaT
-                Rcsc = 0.59
-                rws = Rc
-                rwsp = Rcsc
+                Rso = 1.1854 - 0.647 / AlphaT
+                aso = 0.59
+                Rwso = Rso
+                awso = aso
 
                 'Spin-orbit part
-                Rso = 1.198 + 0.697 / AlphaT ^ 2 + 12.994 / AlphaT ^ 5
+                Rc = 1.198 + 0.697 / AlphaT ^ 2 + 12.994 / AlphaT ^ 5
                 VIN = 0.000000007
 
                 WDEP = 73.55 + 0.0795 * Tmass
@@ -354,7 +354,7 @@ Partial Public Class frmMain
                     Wp = 16 + 16 * AlphaC
                     Wpsr = 0.5187 + 0.0005205 * Tmass
                     VE = -8.4075 + 0.01378 * Tmass
-                    Elab1 = 1.73 * Tzz / (Rso * AlphaT)
+                    Elab1 = 1.73 * Tzz / (Rc * AlphaT)
                 Else
                     V0 = 59.3 - 21 * AlphaC - 0.024 * Tmass
                     V1 = 0.007228 - 0.00000148 * Tmass
@@ -377,10 +377,10 @@ Partial Public Class frmMain
                 W0 = WS * GXPH / (GXPH + WDEP * WDEP)
                 Wp = Wp * GXPH / (GXPH + DELTP * DELTP)
                 Wp = Wp * Math.Exp(-DELTW * H)
-                ' In this set the value stored in Rcp and passed to PParm(11) is computed from
+                ' In this set the value stored in Vso0 and passed to PParm(11) is computed from
                 ' Vso.
-                Rcp = Vso * Math.Exp(-DELTSO * H)
-                rc12 = BP * GXPH / (GXPH + XP * XP)
+                Vso0 = Vso * Math.Exp(-DELTSO * H)
+                Wso0 = BP * GXPH / (GXPH + XP * XP)
                 KCouType = 0
                 KSOType = 0
                 KRadType = 0
@@ -406,19 +406,19 @@ Partial Public Class frmMain
                 Wpr = Wr
                 Wpsr = Wsr
 
-                Rso = R0
+                Rc = R0
 
-                Rcp = 19 * (1 - 0.166 * Math.Log(Elab)) - 3.75 * AlphaC
-                Rc = 0.92 + 0.0305 * AlphaT
+                Vso0 = 19 * (1 - 0.166 * Math.Log(Elab)) - 3.75 * AlphaC
+                Rso = 0.92 + 0.0305 * AlphaT
                 ' Both branches give 0.6 at Elab = 140.
                 If Elab <= 140 Then
-                    Rcsc = 0.768 - 0.0012 * Elab
+                    aso = 0.768 - 0.0012 * Elab
                 Else
-                    Rcsc = 0.6
+                    aso = 0.6
                 End If
-                rc12 = 7.5 * (1 - 0.248 * Math.Log(Elab))
-                rws = 0.877 + 0.036 * AlphaT
-                rwsp = 0.62
+                Wso0 = 7.5 * (1 - 0.248 * Math.Log(Elab))
+                Rwso = 0.877 + 0.036 * AlphaT
+                awso = 0.62
 
                 KCouType = 0
                 KSOType = 0
@@ -464,14 +464,14 @@ Partial Public Class frmMain
                 Wpr = Wr
                 Wpsr = Wsr
 
-                Rso = 1.3
+                Rc = 1.3
                 'Spin-orbit terms
-                Rcp = (7.33 - 0.029 * Elab) / 2
-                Rc = 1.07
-                Rcsc = 0.66
-                rc12 = 0
-                rws = Rc
-                rwsp = Rcsc
+                Vso0 = (7.33 - 0.029 * Elab) / 2
+                Rso = 1.07
+                aso = 0.66
+                Wso0 = 0
+                Rwso = Rso
+                awso = aso
 
                 KCouType = 0
                 KSOType = 0
@@ -488,13 +488,13 @@ Partial Public Class frmMain
         PParm(6) = Wp
         PParm(7) = Wpr
         PParm(8) = Wpsr
-        PParm(9) = Rso
-        PParm(11) = Rcp
-        PParm(12) = Rc
-        PParm(13) = Rcsc
-        PParm(14) = rc12
-        PParm(15) = rws
-        PParm(16) = rwsp
+        PParm(9) = Rc
+        PParm(11) = Vso0
+        PParm(12) = Rso
+        PParm(13) = aso
+        PParm(14) = Wso0
+        PParm(15) = Rwso
+        PParm(16) = awso
         ' This is reached only when no warning was cancelled.
         BParmToText(0)
     End Sub
