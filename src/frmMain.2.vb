@@ -392,12 +392,12 @@ Partial Public Class frmMain
         Dim DLG As frmPlot = Nothing
         Dim PlotAR(NTHdim) As Double
         Dim DataLast As Boolean
-        Dim Must0 As Boolean
+        Dim blRutRatio As Boolean
         ' Item 0 is "AbsX/RutX", which plots RXsc; item 1 plots AXsc.
         If ComboBox5.SelectedIndex = 0 Then
-            Must0 = True
+            blRutRatio = True
         Else
-            Must0 = False
+            blRutRatio = False
         End If
         FormSearch(FText, NFo, FirstO, DLG)
         If FirstO Then
@@ -419,7 +419,7 @@ Partial Public Class frmMain
             'YMIN,YMAX, DELY
             Dim Vmaxx = Double.MinValue
             Dim Vminn = Double.MaxValue
-            If Must0 Then
+            If blRutRatio Then
                 For Jn = 0 To NTHmax
                     Vmaxx = Math.Max(Vmaxx, RXsc(Jn, 0))
                     Vminn = Math.Min(Vminn, RXsc(Jn, 0))
@@ -459,7 +459,7 @@ Partial Public Class frmMain
             DLG.ExpStore(NExpmax, XExpdata)
         End If
 
-        If Must0 Then
+        If blRutRatio Then
             For J = 0 To NTHmax
                 PlotAR(J) = RXsc(J, 0)
             Next
@@ -475,7 +475,7 @@ Partial Public Class frmMain
         ' Columns 1 and 2 hold the near/far split and are plotted only when KntlNF > 0; column 0
         ' is the total.
         If KntlNF > 0 Then  'Near/Far
-            If Must0 Then
+            If blRutRatio Then
                 For J = 0 To NTHmax
                     PlotAR(J) = RXsc(J, 1)
                 Next
@@ -486,7 +486,7 @@ Partial Public Class frmMain
             End If
             DLG.PlotStore(NTHmax, ThetaD, PlotAR, Color.Red, 1, False)
 
-            If Must0 Then
+            If blRutRatio Then
                 For J = 0 To NTHmax
                     PlotAR(J) = RXsc(J, 2)
                 Next
