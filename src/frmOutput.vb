@@ -348,11 +348,11 @@ Public Class frmOutput
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Select Case Ksw
-            Case 1
+            Case PforR.P
                 PotOutput()
-            Case 2
+            Case PforR.S
                 SmatOutput()
-            Case 3
+            Case PforR.R
                 XsecOutput()
         End Select
 
@@ -363,20 +363,20 @@ Public Class frmOutput
 
         ' Size Change
         Select Case Ksw
-            Case 1
+            Case PforR.P
                 Me.Width = 560
                 Me.Height = 550
                 TextBox1.Width = 500
                 TextBox1.Height = 450
                 ' The step box is disabled for the S-matrix table, which lists every L.
                 TextBox2.Enabled = True
-            Case 2
+            Case PforR.S
                 Me.Width = 460
                 Me.Height = 550
                 TextBox1.Width = 400
                 TextBox1.Height = 450
                 TextBox2.Enabled = False
-            Case 3
+            Case PforR.R
                 Me.Width = 460
                 Me.Height = 550
                 TextBox1.Width = 400
