@@ -10,8 +10,8 @@ Public Class FileTests
     End Function
 
     <Fact>
-    Public Sub J14_J13_SavedParametersReadBackIntoEveryField()
-        Dim par = Path.Combine(Path.GetTempPath(), "j14.par")
+    Public Sub SavedParametersReadBackIntoEveryField()
+        Dim par = Path.Combine(Path.GetTempPath(), "saved.par")
         File.Delete(par)
         ' On a system whose decimal separator is a comma too.
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
@@ -47,12 +47,12 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub J11_PotentialFileIsScaledIntoTheCalculationAndRefusedWhenShort()
+    Public Sub PotentialFileIsScaledIntoTheCalculationAndRefusedWhenShort()
         Dim v = Function(r As Double) -40 / (1 + Math.Exp((r - 4.5) / 0.6))
         Dim w = Function(r As Double) -5 / (1 + Math.Exp((r - 5.0) / 0.4))
         Dim rows = Enumerable.Range(0, 201).Select(Function(i) String.Format(CultureInfo.InvariantCulture, "{0:0.0}  {1:R}  {2:R}  0  0", i * 0.1, v(i * 0.1), w(i * 0.1))).ToArray()
-        Dim good = TempFile("j11.pot", {"* R V W VSO WSO", "0.1  201"}.Concat(rows).ToArray())
-        Dim tooShort = TempFile("j11short.pot", {"0.1  201"}.Concat(rows.Take(200)).ToArray())
+        Dim good = TempFile("scaled.pot", {"* R V W VSO WSO", "0.1  201"}.Concat(rows).ToArray())
+        Dim tooShort = TempFile("short.pot", {"0.1  201"}.Concat(rows.Take(200)).ToArray())
         RunMain(Sub(f)
                     Reply(tooShort)
                     f.Button8.PerformClick()
@@ -78,10 +78,10 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub J12_ExperimentalDataReachTheCrossSectionAndPolarizationPlots()
-        Dim good = TempFile("j12.dat", "* angle X error [Pol error]", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02", "/end/", "30  1  1")
-        Dim bad = TempFile("j12bad.dat", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02  7")
-        Dim one = TempFile("j12one.dat", "40  1.5  0.1  0.25  0.02")
+    Public Sub ExperimentalDataReachTheCrossSectionAndPolarizationPlots()
+        Dim good = TempFile("exp.dat", "* angle X error [Pol error]", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02", "/end/", "30  1  1")
+        Dim bad = TempFile("expbad.dat", "10  1.2  0.1", "20  0.8  0.05  0.3  0.02  7")
+        Dim one = TempFile("expone.dat", "40  1.5  0.1  0.25  0.02")
         Dim points = GetType(frmPlot).GetField("XYExpstore", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim stored = Function() CType(points.GetValue(Newest(Of frmPlot)()), Double(,)).Cast(Of Double)()
         RunMain(Sub(f)

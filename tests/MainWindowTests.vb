@@ -1,6 +1,6 @@
 Public Class MainWindowTests
     <Fact>
-    Public Sub J1_StartShowsTheDefaults()
+    Public Sub StartShowsTheDefaults()
         RunMain(Sub(f)
                     Assert.Equal("Renlalor Ver.4.0β", f.Text)
                     Assert.Equal("p(1) + Ni(58)", f.Label12.Text)
@@ -13,7 +13,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J2_CalculateFillsResultsAndEnablesOutputs()
+    Public Sub CalculateFillsResultsAndEnablesOutputs()
         RunMain(Sub(f)
                     Calculate(f)
                     Assert.Empty(Seen)
@@ -35,7 +35,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J2_WarningsStopOrGoOnAsAnswered()
+    Public Sub WarningsStopOrGoOnAsAnswered()
         RunMain(Sub(f)
                     f.TextBox36.Text = "200"
                     f.Button1.PerformClick()
@@ -72,7 +72,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J16_GlobalSetFillsTheBoxesAndWarnsOutsideItsRange()
+    Public Sub GlobalSetFillsTheBoxesAndWarnsOutsideItsRange()
         RunMain(Sub(f)
                     ' Watson-Singh-Segel on p + 12C at 30 MeV, inside its range: no warning.
                     f.TextBox4.Text = "12"
@@ -97,7 +97,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J18_NearFarItemsAreRadioGroupsAndSplitTheCrossSection()
+    Public Sub NearFarItemsAreRadioGroupsAndSplitTheCrossSection()
         RunMain(Sub(f)
                     f.NearFarOnType1ToolStripMenuItem.PerformClick()
                     f.NearFarPolType2ToolStripMenuItem.PerformClick()
@@ -119,7 +119,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J19_OnlySphereSphereEnablesTheProjectileRadius()
+    Public Sub OnlySphereSphereEnablesTheProjectileRadius()
         RunMain(Sub(f)
                     Assert.False(f.TextBox21.Enabled)
                     f.ComboBox2.SelectedIndex = 1

@@ -22,7 +22,7 @@ Public Class ResultWindowTests
     End Function
 
     <Fact>
-    Public Sub J3_PotentialTableListsEachStepAndTheIntegrals()
+    Public Sub PotentialTableListsEachStepAndTheIntegrals()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button2.PerformClick()
@@ -46,7 +46,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J4_SMatrixTableListsEachAllowedLAndJ()
+    Public Sub SMatrixTableListsEachAllowedLAndJ()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button3.PerformClick()
@@ -66,7 +66,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J5_CrossSectionTableHasNearFarOnlyWhenOn()
+    Public Sub CrossSectionTableHasNearFarOnlyWhenOn()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button4.PerformClick()
@@ -84,7 +84,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J6_CopyAllPutsTheTableOnTheClipboard()
+    Public Sub CopyAllPutsTheTableOnTheClipboard()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button3.PerformClick()
@@ -95,7 +95,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J7_PotentialPlotDrawsFiveCurves()
+    Public Sub PotentialPlotDrawsFiveCurves()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button5.PerformClick()
@@ -107,7 +107,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J8_CrossSectionPlotIsLogWithNearFarCurves()
+    Public Sub CrossSectionPlotIsLogWithNearFarCurves()
         RunMain(Sub(f)
                     f.NearFarOnType1ToolStripMenuItem.PerformClick()
                     Calculate(f)
@@ -124,7 +124,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J9_PolarizationPlotRunsFromMinusOneToOne()
+    Public Sub PolarizationPlotRunsFromMinusOneToOne()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button7.PerformClick()
@@ -137,7 +137,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J10_PlotWindowRedrawsRefusesBadAxesReusesAndCopies()
+    Public Sub PlotWindowRedrawsRefusesBadAxesReusesAndCopies()
         RunMain(Sub(f)
                     Calculate(f)
                     f.Button7.PerformClick()
@@ -168,7 +168,7 @@ Public Class ResultWindowTests
     End Sub
 
     <Fact>
-    Public Sub J17_AboutGlobalOPListsTheReferences()
+    Public Sub AboutGlobalOPListsTheReferences()
         RunMain(Sub(f)
                     f.GOP99ToolStripMenuItem.PerformClick()
                     Dim a = Newest(Of frmAbout)()

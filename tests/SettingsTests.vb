@@ -1,8 +1,8 @@
 Public Class SettingsTests
     <Fact>
-    Public Sub J20_IniStringsAreWrittenAndReadBack()
-        Dim ini = AppPath & "\j20.ini"
-        File.Delete(Path.Combine(AppPath, "j20.ini"))
+    Public Sub IniStringsAreWrittenAndReadBack()
+        Dim ini = AppPath & "\strings.ini"
+        File.Delete(Path.Combine(AppPath, "strings.ini"))
         Assert.True(WriteIniString("File", "Potential", """/data/pot.dat"" ; potential file", ini))
         Assert.True(WriteIniString("File", "Exp Data", """/data/exp.dat"" ; exp data file", ini))
         Assert.True(WriteIniString("Color", "0", """Black"" ; ColorName", ini))
@@ -16,7 +16,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J15_ExitWritesTheSettingsThatTheNextStartReads()
+    Public Sub ExitWritesTheSettingsThatTheNextStartReads()
         Dim ini = Path.Combine(AppPath, "renlalor.ini")
         Dim nthdim = 0
         Dim parameters = ""

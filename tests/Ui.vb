@@ -56,7 +56,7 @@ Friend Module Ui
     End Sub
 
     ''' <summary>
-    ''' J2 through the code's own chain, with the Becchetti-Greenlees set on the reaction in the boxes.
+    ''' Calculates through the code's own chain, with the Becchetti-Greenlees set on the reaction in the boxes.
     ''' </summary>
     Sub Calculate(f As frmMain)
         f.GOP1ToolStripMenuItem.PerformClick()
