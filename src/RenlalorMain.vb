@@ -696,7 +696,6 @@ Module RenlalorMain
         Dim NSmax As Integer = Int(Pspin * 2 + 0.01)
         Dim SRSMAX As Integer = Int(Pspin + 0.01)
         Dim FS = Pspin
-        Dim SIGSUM As Integer = NSmax
         If Ident > 0 Then CVkay *= 2
 
         Dim NVdim As Integer
@@ -726,10 +725,10 @@ Module RenlalorMain
 
         '------- Coulomb amplitude(shifted), fcr& fci
         Call RenlalorSub.SigCou(Eta, Lmax, SigmaL)
-        Dim SIGKKK As Double = SigmaL(0)
-        Call RenlalorSub.FCoul(Eta, Fkay, Ident, NTHmax, SIGKKK, ThetaD, FCLR, FCLI)
+        Dim Sigma0 As Double = SigmaL(0)
+        Call RenlalorSub.FCoul(Eta, Fkay, Ident, NTHmax, Sigma0, ThetaD, FCLR, FCLI)
         If KntlNF = 1 Then
-            Call RenlalorSub.FCouNF(Eta, Fkay, Ident, NTHmax, SIGKKK, ThetaD, FCLR, FCLI)
+            Call RenlalorSub.FCouNF(Eta, Fkay, Ident, NTHmax, Sigma0, ThetaD, FCLR, FCLI)
         ElseIf KntlNF = 2 Then
             For IT = 0 To NTHmax
                 ' With KntlNF=2 all Coulomb amplitude goes into component 1 and component 2 gets
@@ -742,8 +741,8 @@ Module RenlalorMain
         End If
 
         '----- spherical harmonics and Legendre functnctions
-        Call RenlalorSub.PlmFun(Lmax, SIGSUM, NTHmax, ThetaD, PLM)
-        If KntlNF > 0 Then Call RenlalorSub.QlmFun(Lmax, SIGSUM, NTHmax, ThetaD, QLM)
+        Call RenlalorSub.PlmFun(Lmax, NSmax, NTHmax, ThetaD, PLM)
+        If KntlNF > 0 Then Call RenlalorSub.QlmFun(Lmax, NSmax, NTHmax, ThetaD, QLM)
 
         '----- Scat. amp. (nuclear), F[i] [fri & fii]
         ReacX = 0.0 : TotELX = 0.0
