@@ -29,11 +29,10 @@ Partial Public Class frmMain
         Dim Rwso, awso, Wso0 As Double
         Dim Vso As Double
 
-        Dim index2 As Integer = index  'Global index for different cases
         Dim s As String
         ParmRead()
         ' Indices below 20 are nucleon sets, and 20 or above are deuteron sets.
-        If index2 < 20 Then
+        If index < 20 Then
             If (Math.Abs(Pmass - 1) > 0.1) Or (Pzz > 1.1) Then
                 s = "Projectile is not NUCLEON." + vbCrLf + "This set is valid ONLY for Nucleon!"
                 ' OK goes on with out-of-range input. Cancel leaves PParm and the table untouched.
@@ -78,7 +77,7 @@ Partial Public Class frmMain
         s = "This set is OK for "
         ' An index with no matching case writes all parameters as zero and leaves the K*Type
         ' fields unchanged.
-        Select Case index2
+        Select Case index
             Case 1
                 If (Tmass <= 40) Or (Elab > 50) Then
                     s = s + "Tmass>40, Elab<50."
