@@ -144,7 +144,7 @@ Module RenlalorSub
         End If
         If j3 = 0 Then
             ' j1-m1 is even here, so the power is exactly +1 or -1. j2+1 is 2*j2+1 in real units.
-            Clebsh = ((-1.0) ^ ((j1 - m1) / 2)) / Math.Sqrt(CDbl(j2 + 1))
+            Clebsh = ((-1.0) ^ ((j1 - m1) / 2)) / Math.Sqrt(j2 + 1)
             GoTo over
         End If
 

@@ -707,7 +707,7 @@ Public Class frmPlot
         Dim j1, i3 As Integer
         Dim amaxa, afrac As Double
         Dim i1, i2 As Integer
-        Dim YMIN0, Smin, Smax As String
+        Dim afracStr, Smin, Smax As String
 
         Dim SwSeisu As Integer = 5
         Dim fmt1 As String = "0.00E+0"
@@ -729,8 +729,8 @@ Public Class frmPlot
             ' Position of the first nonzero decimal (0.05 gives 2); i2 counts the written decimals
             ' (0.25 gives 2).
             i1 = Math.Max(i1, Math.Abs(Int(Math.Log10(afrac))))
-            YMIN0 = afrac.ToString("f20").TrimEnd(CType("0", Char))
-            i2 = Math.Max(i2, YMIN0.Length - YMIN0.IndexOf("."c) - 1)
+            afracStr = afrac.ToString("f20").TrimEnd("0"c)
+            i2 = Math.Max(i2, afracStr.Length - afracStr.IndexOf("."c) - 1)
         End If
         ' The decimals of min and max count only when the range stays on one side of zero;
         ' otherwise only the step decides.
@@ -739,15 +739,15 @@ Public Class frmPlot
             afrac = afrac - Int(afrac)
             If afrac > 0 Then
                 i1 = Math.Max(i1, Math.Abs(Int(Math.Log10(afrac))))
-                YMIN0 = afrac.ToString("f20").TrimEnd(CType("0", Char))
-                i2 = Math.Max(i2, YMIN0.Length - YMIN0.IndexOf("."c) - 1)
+                afracStr = afrac.ToString("f20").TrimEnd("0"c)
+                i2 = Math.Max(i2, afracStr.Length - afracStr.IndexOf("."c) - 1)
             End If
             afrac = Math.Abs(amax)
             afrac = afrac - Int(afrac)
             If afrac > 0 Then
                 i1 = Math.Max(i1, Math.Abs(Int(Math.Log10(afrac))))
-                YMIN0 = afrac.ToString("f20").TrimEnd(CType("0", Char))
-                i2 = Math.Max(i2, YMIN0.Length - YMIN0.IndexOf("."c) - 1)
+                afracStr = afrac.ToString("f20").TrimEnd("0"c)
+                i2 = Math.Max(i2, afracStr.Length - afracStr.IndexOf("."c) - 1)
             End If
         End If
 
