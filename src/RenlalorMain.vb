@@ -163,18 +163,18 @@ Module RenlalorMain
                 FFMM = 2 * Rmass * 931.49410242 / FACAVV
                 Fkay = Math.Sqrt(FFMM * Ecm)
             Case 2      '入射エネルギーは実験系で相対論的
-                Dim mp, mt, Ep, MM2, bet, Ec, Pc, FFMMX As Double
+                Dim mp, mt, Ep, MM2, Et, Ec, Pc, FFMMX As Double
                 mp = Pmass * 931.49410242
                 mt = Tmass * 931.49410242
                 Ep = Elab + mp
-                ' MM2 is the invariant mass, and Ec and bet are the projectile and target energies
+                ' MM2 is the invariant mass, and Ec and Et are the projectile and target energies
                 ' in the c.m. frame. Fkay = mt pLab/MM2 is the c.m. momentum.
                 MM2 = Math.Sqrt(mp ^ 2 + mt ^ 2 + 2 * mt * Ep)
                 Ec = (mp ^ 2 + mt * Ep) / MM2
-                bet = (mt ^ 2 + mt * Ep) / MM2
+                Et = (mt ^ 2 + mt * Ep) / MM2
                 Pc = Math.Sqrt(Ep ^ 2 - mp ^ 2) / 197.3269804
                 Fkay = mt / MM2 * Pc
-                FFMMX = (Ec + mp) * (bet + mt) / (Ec + mp + bet + mt) / 2
+                FFMMX = (Ec + mp) * (Et + mt) / (Ec + mp + Et + mt) / 2
                 ' Ecm and Rmass are derived back from Fkay through FFMMX, so all three stay
                 ' consistent with Ecm = (hbar c k)^2/(2 FFMMX).
                 Ecm = (Fkay * 197.3269804) ^ 2 / (2 * FFMMX)
